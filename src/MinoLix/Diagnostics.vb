@@ -1,4 +1,6 @@
 Imports System.Configuration
+Imports System.IO
+Imports System.Net.Configuration
 Imports System.Net.Mail
 Imports System.Text
 Imports System.Web
@@ -61,6 +63,13 @@ Namespace MinoLix.Web
 
             Using message As New MailMessage(ConfigurationManager.AppSettings("ErrorEmailFrom"), ConfigurationManager.AppSettings("ErrorEmailTo"), "Error on " & PageName, body.ToString())
                 Using client As New SmtpClient()
+                    ' Mono's SmtpClient takes the host from web.config but not the delivery method,
+                    ' so that and the pickup folder (relative to the site's folder) are set here.
+                    Dim settings As SmtpSection = CType(ConfigurationManager.GetSection("system.net/mailSettings/smtp"), SmtpSection)
+                    client.DeliveryMethod = settings.DeliveryMethod
+                    If settings.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory Then
+                        client.PickupDirectoryLocation = Path.GetFullPath(Path.Combine(HttpRuntime.AppDomainAppPath, settings.SpecifiedPickupDirectory.PickupDirectoryLocation))
+                    End If
                     client.Send(message)
                 End Using
             End Using
