@@ -81,7 +81,10 @@
                             <ajaxToolkit:ValidatorCalloutExtender ID="ValidatorCalloutExtender11" runat="server" TargetControlID="RequiredFieldValidator11" />
                         </p>
                     </fieldset>
-                    <asp:ImageButton ID="btnNext" runat="server" AlternateText="Next" />
+                    <%-- Under Mono an ImageButton that causes validation posts back twice, by script and by
+                         its own submit; validating in OnClientClick instead posts back once. --%>
+                    <asp:ImageButton ID="btnNext" runat="server" AlternateText="Next" CausesValidation="false"
+                        OnClientClick="if (typeof(Page_ClientValidate) == 'function') return Page_ClientValidate();" />
                 </asp:Panel>
             </ContentTemplate>
         </asp:UpdatePanel>
