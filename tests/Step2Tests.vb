@@ -103,6 +103,10 @@ Public Class Step2Tests
         browser.Post("ddlCity", "ddlCity", "Columbus", "txtPurchaseDate", "8/1/2026")
         browser.Post("ddlCity", "ddlCity", "Dayton")
         Assert.Equal({"*Dealer Name", "Dayton Tire", "Summer Tires"}, browser.Options("ddlDealerName"))
+
+        browser.Post("ddlDealerName", "ddlDealerName", "Summer Tires", "txtPurchaseDate", "")
+        Assert.Equal("Purchase Date", PopupTitle(browser))
+        Assert.Equal("Summer Tires", browser.Field("ddlDealerName"))
     End Sub
 
     <Fact>
@@ -123,20 +127,10 @@ Public Class Step2Tests
         Assert.Equal({"*Model of Car", "Escape", "F-150"}, browser.Options("ddlCarModel"))
     End Sub
 
-    <Fact>
-    Public Sub NextWithMistakesCountsAndListsThem()
-        Dim browser As Browser = SignedIn("alice")
-        browser.Post("", "btnNext.x", "5", "btnNext.y", "5")
-
-        Assert.Equal("Validation Error", PopupTitle(browser))
-        Assert.Contains("2 error(s) found.", browser.Html)
-        Assert.Contains("'Date of purchase' is a required entry.", browser.Html)
-        Assert.Contains("There are multiple locations for this dealer.", browser.Html)
-    End Sub
-
     Public Shared ReadOnly Property BadPurchaseDates As IEnumerable(Of Object())
         Get
-            Return {New Object() {"12-01-2026", "'Date of purchase' is not a valid date."},
+            Return {New Object() {"", "'Date of purchase' is a required entry."},
+                    New Object() {"12-01-2026", "'Date of purchase' is not a valid date."},
                     New Object() {DaysFromToday(1), "'Date of purchase' cannot be in the future."},
                     New Object() {DaysFromToday(-367), "'Date of purchase' cannot be more than one year old."}}
         End Get
@@ -144,12 +138,14 @@ Public Class Step2Tests
 
     <Theory>
     <MemberData(NameOf(BadPurchaseDates))>
-    Public Sub NextRejectsBadPurchaseDates(ByVal purchaseDate As String, ByVal message As String)
+    Public Sub NextWithMistakesCountsAndListsThem(ByVal purchaseDate As String, ByVal message As String)
         Dim browser As Browser = SignedIn("alice")
         browser.Post("", "txtPurchaseDate", purchaseDate, "btnNext.x", "5", "btnNext.y", "5")
 
+        Assert.Equal("Validation Error", PopupTitle(browser))
         Assert.Contains("2 error(s) found.", browser.Html)
         Assert.Contains(message, browser.Html)
+        Assert.Contains("There are multiple locations for this dealer.", browser.Html)
     End Sub
 
     <Fact>
