@@ -143,9 +143,23 @@ Public Class Step2Tests
         browser.Post("", "txtPurchaseDate", purchaseDate, "btnNext.x", "5", "btnNext.y", "5")
 
         Assert.Equal("Validation Error", PopupTitle(browser))
-        Assert.Contains("2 error(s) found.", browser.Html)
+        Assert.Contains("7 error(s) found.", browser.Html)
         Assert.Contains(message, browser.Html)
         Assert.Contains("There are multiple locations for this dealer.", browser.Html)
+    End Sub
+
+    <Fact>
+    Public Sub NextWithoutTireOrVehicleListsThem()
+        Dim browser As Browser = SignedIn("alice")
+        browser.Post("ddlDealerState", "ddlDealerState", "Ohio")
+        browser.Post("ddlCity", "ddlCity", "Columbus", "txtPurchaseDate", DaysFromToday(-1))
+        browser.Post("ddlDealerName", "ddlDealerName", "Wheel Works")
+        browser.Post("", "btnNext.x", "5", "btnNext.y", "5")
+
+        Assert.Equal("Validation Error", PopupTitle(browser))
+        Assert.Contains("5 error(s) found.", browser.Html)
+        Assert.Contains("'Tire Model' is a required selection.", browser.Html)
+        Assert.Contains("'Model of Car' is a required selection.", browser.Html)
     End Sub
 
     <Fact>

@@ -192,7 +192,7 @@ Partial Class CydeTec_User_Step2
 
     Public WriteOnly Property TireModel() As String
         Set(ByVal value As String)
-            ddlTireModel.SelectedValue = "Value"
+            ddlTireModel.SelectedValue = value
             ddlTireModel.DataTextField = "Text"
             ddlTireModel.DataBind()
         End Set
@@ -486,6 +486,33 @@ Partial Class CydeTec_User_Step2
             Else
                 sErrorMessage.Append("There are multiple locations for this dealer. Please choose the location of the dealer where your tire purchase was made.")
             End If
+            iErrorCount += 1
+        End If
+
+        ' Index 0 is each list's prompt, and a list emptied by a reset above it has no selection
+        ' (-1). SavePageData reads all five of these lists.
+        If ddlTireModel.SelectedIndex < 1 Then
+            sErrorMessage.Append("'Tire Model'").Append(" is a required selection.<br />")
+            iErrorCount += 1
+        End If
+
+        If ddlTireSize.SelectedIndex < 1 Then
+            sErrorMessage.Append("'Tire Size'").Append(" is a required selection.<br />")
+            iErrorCount += 1
+        End If
+
+        If ddlYear.SelectedIndex < 1 Then
+            sErrorMessage.Append("'Year of Car'").Append(" is a required selection.<br />")
+            iErrorCount += 1
+        End If
+
+        If ddlCarMake.SelectedIndex < 1 Then
+            sErrorMessage.Append("'Make of Car'").Append(" is a required selection.<br />")
+            iErrorCount += 1
+        End If
+
+        If ddlCarModel.SelectedIndex < 1 Then
+            sErrorMessage.Append("'Model of Car'").Append(" is a required selection.<br />")
             iErrorCount += 1
         End If
 
