@@ -705,14 +705,14 @@ Partial Class CydeTec_User_Step2
         step2Presenter.GetTireSizes(PromotionID, ddlTireModel.SelectedValue)
     End Sub
 
-    Protected Sub LoadVehicleMakeData(ByVal yearD As Integer)
+    Protected Sub LoadVehicleMakeData(ByVal yearID As Integer)
         Dim parameters As String = String.Empty
 
-        ' Produces trace text of the form "yearD=" followed by the year ID, for example "yearD=5".
-        parameters = "yearD=" & yearD.ToString()
+        ' Produces trace text of the form "yearID=" followed by the year ID, for example "yearID=5".
+        parameters = "yearID=" & yearID.ToString()
 
         Diagnostics.CurrentContext.AddTraceInfo([GetType].Name, "LoadVehicleMakeData", parameters)
-        step2Presenter.GetVehicleMakes(Me.PromotionID, yearD)
+        step2Presenter.GetVehicleMakes(Me.PromotionID, yearID)
     End Sub
 
     Protected Sub LoadVehicleModelData(ByVal promotionID As Integer, ByVal makeID As Integer, ByVal yearID As Integer)
