@@ -324,14 +324,14 @@ Partial Class CydeTec_User_Step2
             End If
 
             If Profile.CartID > 0 Then
-                CartID = Integer.Parse(Profile.CartID)
+                CartID = Profile.CartID
             Else
                 ' Redirect with False does not stop the page. The rest of Load still runs on this
                 ' request, including LoadPageData on a first visit.
                 HttpContext.Current.Response.Redirect("~/CydeTec/dashboard.aspx", False)
             End If
             If Profile.PromotionID > 0 Then
-                PromotionID = Integer.Parse(Profile.PromotionID)
+                PromotionID = Profile.PromotionID
             Else
                 HttpContext.Current.Response.Redirect("~/CydeTec/dashboard.aspx", False)
             End If
@@ -573,12 +573,10 @@ Partial Class CydeTec_User_Step2
 
         ' The text has already passed the M/d/yyyy check in ValidatePageData. Parse uses the
         ' current culture here.
-        pageData.PurchaseDate = (DateTime.Parse(txtPurchaseDate.Text.Trim()))
+        pageData.PurchaseDate = DateTime.Parse(txtPurchaseDate.Text.Trim())
 
-        ' nullableInteger is never assigned, so TireSizeID is saved as null and the size travels
-        ' only as text in TireSizeOther.
-        Dim nullableInteger As Nullable(Of Integer)
-        pageData.TireSizeID = nullableInteger
+        ' TireSizeID is saved as null, and the size travels only as text in TireSizeOther.
+        pageData.TireSizeID = Nothing
 
         ' Save the model name therefore blanking the tire ID.
         pageData.TireModelOther = ddlTireModel.SelectedItem.Text
